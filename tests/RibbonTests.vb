@@ -1,0 +1,32 @@
+Imports Microsoft.Win32
+
+Public Class RibbonTests
+
+   Private Shared ReadOnly registry As String = TestFiles.NewFolder()
+
+   ''' <summary>The label of the ribbon's one button after the host raises Load, with InstallLocation
+   ''' set in a registry of the test's own.</summary>
+   Private Shared Function LabelAfterLoad(ByVal installLocation As String) As String
+      Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", registry)
+      Using key As RegistryKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\PLUS\UpicNotepadOffice")
+         key.SetValue("InstallLocation", installLocation)
+      End Using
+      Dim ribbon As New UPIC_ribbon1
+      ribbon.RaiseLoad()
+      Return ribbon.Tabs(0).Groups(0).Items(0).Label
+   End Function
+
+   <Fact>
+   Public Sub LabelComesFromTheIniInTheInstallFolder()
+      Dim folder As String = TestFiles.NewFolder()
+      File.WriteAllText(folder & "\UpicNotepadOffice.ini",
+                        "[OTHER]" & vbLf & "ID001=wrong" & vbLf & "[menu_string]" & vbLf & "ID000 = no" & vbLf & " id001 =  プリント " & vbLf)
+      Assert.Equal("プリント", LabelAfterLoad(folder))
+   End Sub
+
+   <Fact>
+   Public Sub LabelStaysDefaultWithoutTheIni()
+      Assert.Equal("印刷", LabelAfterLoad(TestFiles.NewFolder()))
+   End Sub
+
+End Class
