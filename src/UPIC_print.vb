@@ -120,7 +120,7 @@ Public Class UPIC_print
             printDoc.PrinterSettings.ToPage = printCtrl.PrinterSettings.ToPage
 
             printDoc.PrinterSettings.PrinterName = printCtrl.PrinterSettings.PrinterName
-            printDoc.PrinterSettings.PrintToFile = printCtrl.PrintToFile
+            printDoc.PrinterSettings.PrintToFile = printCtrl.PrinterSettings.PrintToFile
             ' The requested copy count is kept here and the printer is told one copy.
             ' PrintHandler repeats pages itself, so copies and collation are applied once and
             ' not again by the driver.

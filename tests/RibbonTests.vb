@@ -2,18 +2,13 @@ Imports Microsoft.Win32
 
 Public Class RibbonTests
 
-   Private Shared ReadOnly registry As String = TestFiles.NewFolder()
-
-   ''' <summary>The label of the ribbon's one button after the host raises Load, with InstallLocation
-   ''' set in a registry of the test's own.</summary>
+   ''' <summary>The button's label after Load, with InstallLocation set in a registry of the test's own.</summary>
    Private Shared Function LabelAfterLoad(ByVal installLocation As String) As String
-      Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", registry)
+      Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Host.Registry)
       Using key As RegistryKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\PLUS\UpicNotepadOffice")
          key.SetValue("InstallLocation", installLocation)
       End Using
-      Dim ribbon As New UPIC_ribbon1
-      ribbon.RaiseLoad()
-      Return ribbon.Tabs(0).Groups(0).Items(0).Label
+      Return Host.LoadedPrintButton().Label
    End Function
 
    <Fact>
