@@ -4,9 +4,9 @@ Public Class ConvertTests
 
    <Fact>
    Public Sub FitsThePictureIntoTheCanvasKeepingItsAspect()
-      Dim folder As String = TestFiles.NewFolder()
+      Dim folder As String = Host.NewFolder()
       Dim inputFile As String = Path.Combine(folder, "in.bmp")
-      TestFiles.SolidPicture(inputFile, 400, 300, Color.Red)
+      Host.SolidPicture(inputFile, 400, 300, Color.Red)
       Dim conv As New UPIC_convert
 
       For Each canvas As Size In {New Size(1100, 850), New Size(850, 1100)}
@@ -23,7 +23,7 @@ Public Class ConvertTests
 
    <Fact>
    Public Sub MissingInputGivesANegativeCodeAndNoOutput()
-      Dim folder As String = TestFiles.NewFolder()
+      Dim folder As String = Host.NewFolder()
       Dim outputFile As String = Path.Combine(folder, "out.bmp")
       Assert.True(New UPIC_convert().UPIC_conv(Path.Combine(folder, "none.bmp"), outputFile, 1100, 850) < 0)
       Assert.False(File.Exists(outputFile))

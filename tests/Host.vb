@@ -6,16 +6,27 @@ Imports PowerPoint = Microsoft.Office.Interop.PowerPoint
 ''' loaded, the add-in's dialogs answered from a WinForms timer, and the printed pages read back.</summary>
 Public Module Host
 
-   Public ReadOnly Registry As String = TestFiles.NewFolder()
+   Public ReadOnly Registry As String = NewFolder()
    Private ReadOnly SlideColours As Color() = {Color.Red, Color.Lime, Color.Blue, Color.Yellow}
+
+   Public Function NewFolder() As String
+      Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "upic-test-" & Guid.NewGuid().ToString("N"))).FullName
+   End Function
+
+   Public Sub SolidPicture(ByVal file As String, ByVal width As Integer, ByVal height As Integer, ByVal colour As Color)
+      Using picture As New Bitmap(width, height), g As Graphics = Graphics.FromImage(picture)
+         g.Clear(colour)
+         picture.Save(file, Imaging.ImageFormat.Png)
+      End Using
+   End Sub
 
    ''' <summary>Opens solid-colour slides of this size; the add-in's temp folder is "temp" in the folder returned.</summary>
    Public Function OpenSlides(ByVal count As Integer, ByVal width As Integer, ByVal height As Integer) As String
-      Dim folder As String = TestFiles.NewFolder()
+      Dim folder As String = NewFolder()
       Dim files(count - 1) As String
       For i As Integer = 0 To count - 1
          files(i) = Path.Combine(folder, "slide" & i + 1 & ".png")
-         TestFiles.SolidPicture(files(i), width, height, SlideColours(i))
+         SolidPicture(files(i), width, height, SlideColours(i))
       Next
       Call New PowerPoint.Application().OpenPictures(files)
       Environment.SetEnvironmentVariable("temp", Directory.CreateDirectory(Path.Combine(folder, "temp")).FullName & "/")
@@ -92,7 +103,7 @@ Public Module Host
    ''' <summary>The PostScript file's pages rendered by Ghostscript: for each, the number of the
    ''' slide whose colour fills its middle, and "L" or "P" for a landscape or portrait page.</summary>
    Public Function PrintedPages(ByVal printFile As String) As List(Of String)
-      Dim folder As String = TestFiles.NewFolder()
+      Dim folder As String = NewFolder()
       Process.Start("gs", "-q -dSAFER -dBATCH -dNOPAUSE -sDEVICE=png16m -r10 -o """ & folder & "/%03d.png"" """ & printFile & """").WaitForExit()
       Dim pages As New List(Of String)
       For Each pageFile As String In Directory.GetFiles(folder).OrderBy(Function(f) f)

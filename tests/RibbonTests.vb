@@ -13,7 +13,7 @@ Public Class RibbonTests
 
    <Fact>
    Public Sub LabelComesFromTheIniInTheInstallFolder()
-      Dim folder As String = TestFiles.NewFolder()
+      Dim folder As String = Host.NewFolder()
       File.WriteAllText(folder & "\UpicNotepadOffice.ini",
                         "[OTHER]" & vbLf & "ID001=wrong" & vbLf & "[menu_string]" & vbLf & "ID000 = no" & vbLf & " id001 =  プリント " & vbLf)
       Assert.Equal("プリント", LabelAfterLoad(folder))
@@ -21,7 +21,7 @@ Public Class RibbonTests
 
    <Fact>
    Public Sub LabelStaysDefaultWithoutTheIni()
-      Assert.Equal("印刷", LabelAfterLoad(TestFiles.NewFolder()))
+      Assert.Equal("印刷", LabelAfterLoad(Host.NewFolder()))
    End Sub
 
 End Class
