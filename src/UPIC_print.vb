@@ -156,7 +156,7 @@ Public Class UPIC_print
                ' Cancelling the save dialog returns -18 and nothing is printed.
                Dim dialog As System.Windows.Forms.SaveFileDialog = New System.Windows.Forms.SaveFileDialog()
                dialog.FileName = "output.prn"
-               dialog.InitialDirectory = "%userprofile%\My Documents"
+               dialog.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
                dialog.Filter = "PRNファイル(*.prn)|*.prn|すべてのファイル(*.*)|*.*"
                dialog.FilterIndex = 1
                dialog.Title = "保存先を選択してください"
@@ -172,9 +172,9 @@ Public Class UPIC_print
             ' image size is known.
             printDoc.DefaultPageSettings.Margins = myMargin
 
-            If printDoc.PrinterSettings.FromPage > printDoc.PrinterSettings.ToPage Then
-               ' A range entered backwards makes PrintHandler step down through the pages
-               ' instead of up.
+            If printDoc.PrinterSettings.PrintRange = PrintRange.SomePages And printDoc.PrinterSettings.FromPage > printDoc.PrinterSettings.ToPage Then
+               ' A page range entered backwards makes the export and PrintHandler step down
+               ' through the pages instead of up.
                PrintReverse = True
             Else
                PrintReverse = False
@@ -190,10 +190,9 @@ Public Class UPIC_print
          printCtrl.Dispose()
 
       Catch ex As Exception
-
+         ret_macro = -1
       End Try
-      ' Stays 0 when the dialog is cancelled. If an exception is caught above, whatever code
-      ' was set before it is returned.
+      ' Stays 0 when the dialog is cancelled, and is -1 when an exception is caught above.
       Return ret_macro
    End Function
 
@@ -206,8 +205,8 @@ Public Class UPIC_print
    ' 備考:
    '----------------------------------------------------------------------
    Private Function UPIC_Print() As Integer
-      ' -1 survives only if no export or conversion ran. Otherwise each call overwrites it, so
-      ' the result of the last UPIC_conv call is returned.
+      ' -1 survives only if no export or conversion ran, and is set again when an error stops
+      ' the print. Otherwise the result of the last UPIC_conv call is returned.
       Dim ret_macro As Integer = -1
       Dim output As Image
       Try
@@ -242,6 +241,7 @@ Public Class UPIC_print
             For CurrentPage = 1 To slidesCount
                'スライドの画像として必要な部分を切り出し、画像ファイルをそれぞれ保存する。
                ret_macro = Input(filepath_working & FILENAME_INPUT & CurrentPage & FILENAME_EXTENSION, slidesIndex(CurrentPage))
+               If ret_macro < 0 Then Return ret_macro
                '----UPICファイル保存-----
                ret_macro = convBMP.UPIC_conv(filepath_working & FILENAME_INPUT & CurrentPage & FILENAME_EXTENSION, filepath_working & FILENAME_OUTPUT & CurrentPage & FILENAME_EXTENSION, printDoc.DefaultPageSettings.Bounds.Width, printDoc.DefaultPageSettings.Bounds.Height)
 
@@ -252,15 +252,17 @@ Public Class UPIC_print
             CurrentPage = 1
             'スライドの画像として必要な部分を切り出し、画像ファイルをそれぞれ保存する。
             ret_macro = Input(filepath_working & FILENAME_INPUT & 1 & FILENAME_EXTENSION, application.ActiveWindow.Selection.SlideRange.SlideIndex)
+            If ret_macro < 0 Then Return ret_macro
             '----UPICファイル保存-----
             ret_macro = convBMP.UPIC_conv(filepath_working & FILENAME_INPUT & 1 & FILENAME_EXTENSION, filepath_working & FILENAME_OUTPUT & 1 & FILENAME_EXTENSION, printDoc.DefaultPageSettings.Bounds.Width, printDoc.DefaultPageSettings.Bounds.Height)
          Else
-            For SlidePage = printDoc.PrinterSettings.FromPage To printDoc.PrinterSettings.ToPage
+            For SlidePage = printDoc.PrinterSettings.FromPage To printDoc.PrinterSettings.ToPage Step If(PrintReverse, -1, 1)
                ' File numbers start at 1 whatever FromPage is. Slides 3 to 5 become files 1, 2
                ' and 3.
                CurrentPage = CurrentPage + 1
                'スライドの画像として必要な部分を切り出し、画像ファイルをそれぞれ保存する。
                ret_macro = Input(filepath_working & FILENAME_INPUT & CurrentPage & FILENAME_EXTENSION, SlidePage)
+               If ret_macro < 0 Then Return ret_macro
                '----UPICファイル保存-----
                ret_macro = convBMP.UPIC_conv(filepath_working & FILENAME_INPUT & CurrentPage & FILENAME_EXTENSION, filepath_working & FILENAME_OUTPUT & CurrentPage & FILENAME_EXTENSION, printDoc.DefaultPageSettings.Bounds.Width, printDoc.DefaultPageSettings.Bounds.Height)
             Next
@@ -272,7 +274,8 @@ Public Class UPIC_print
          getReductRate(printDoc.DefaultPageSettings.Bounds.Width, printDoc.DefaultPageSettings.Bounds.Height, output.Width, output.Height)
 
          PrintPage = printDoc.PrinterSettings.ToPage - printDoc.PrinterSettings.FromPage + 1
-         CurrentPrintPage = printDoc.PrinterSettings.FromPage
+         ' A selection's temp files are numbered from 1, whatever page range was typed.
+         CurrentPrintPage = If(printDoc.PrinterSettings.PrintRange = PrintRange.Selection, 1, printDoc.PrinterSettings.FromPage)
          ' Image.FromFile holds the file open until Dispose, so it is released before printing
          ' and before the temp files are deleted.
          output.Dispose()
@@ -286,7 +289,7 @@ Public Class UPIC_print
          Kill(filepath_working & "\inputUPIC" & "*.bmp")
          Kill(filepath_working & "\outputUPIC" & "*.bmp")
       Catch ex As Exception
-
+         ret_macro = -1
       End Try
       Return ret_macro
    End Function
@@ -415,8 +418,8 @@ Public Class UPIC_print
                End If
             Else
                ' Turns the page number into a file number. With FromPage 3, page 4 reads
-               ' outputUPIC2.bmp.
-               output = Image.FromFile(filepath_working & FILENAME_OUTPUT & CurrentPrintPage - printDoc.PrinterSettings.FromPage + 1 & FILENAME_EXTENSION)
+               ' outputUPIC2.bmp; with FromPage 5 and ToPage 3, page 4 reads it too.
+               output = Image.FromFile(filepath_working & FILENAME_OUTPUT & Math.Abs(CurrentPrintPage - printDoc.PrinterSettings.FromPage) + 1 & FILENAME_EXTENSION)
                e.Graphics.DrawImage(output, e.MarginBounds)
                If printDoc.PrinterSettings.Collate Then
                   If CurrentPrintPage = printDoc.PrinterSettings.ToPage Then
@@ -494,8 +497,8 @@ Public Class UPIC_print
          size.Width = VcbWidth - printDoc.DefaultPageSettings.HardMarginX * 2
          ' The image is proportionally wider than the page, so its width fills the page less
          ' both hard margins and its height follows. Example: page 1100 x 850, image 720 x 540
-         ' (ratio 1.333 > 1.294) and HardMarginX 10 give size 1080 x 810, with Left 0, Right
-         ' 20, Top 10 and Bottom 30.
+         ' (ratio 1.333 > 1.294) and hard margins of 10 give size 1080 x 810, with Left 0,
+         ' Right 20, Top 10 and Bottom 30.
          size.Height = size.Width / imgRate
 
          '左右のマージンをHardまで広げる
@@ -506,7 +509,7 @@ Public Class UPIC_print
          Newmargin.Right = (printDoc.DefaultPageSettings.HardMarginX * 2)
 
          ' 上下のマージンの計算（均等割り付け)
-         Newmargin.Top = (VcbHeight - size.Height) / 2 - printDoc.DefaultPageSettings.HardMarginX
+         Newmargin.Top = (VcbHeight - size.Height) / 2 - printDoc.DefaultPageSettings.HardMarginY
          ' Top subtracts the hard margin because positions are measured from the printable
          ' origin. Bottom takes the remainder, so Top + height + Bottom equals the page height.
          Newmargin.Bottom = VcbHeight - (Newmargin.Top + size.Height)
@@ -518,7 +521,7 @@ Public Class UPIC_print
          size.Width = size.Height * imgRate
 
          ' 左右のマージンの計算（均等割り付け)
-         Newmargin.Left = (VcbWidth - size.Width) / 2 - printDoc.DefaultPageSettings.HardMarginY
+         Newmargin.Left = (VcbWidth - size.Width) / 2 - printDoc.DefaultPageSettings.HardMarginX
          ' Right takes the remainder, so Left + width + Right equals the page width.
          Newmargin.Right = VcbWidth - (size.Width + Newmargin.Left)
 

@@ -41,12 +41,14 @@ Public Class PrintTests
    End Sub
 
    <Fact>
-   Public Sub CancellingTheSaveDialogReturnsMinus18AndWritesNothing()
+   Public Sub CancellingTheSaveDialogOrAnErrorReturnsANegativeCode()
       Dim folder As String = Host.OpenSlides(2, 400, 300)
       Dim code As Integer
       Host.Answering(Sub() code = New UPIC_print().print(New PowerPoint.Application), Host.PrintDialogAnswer("&All"), AddressOf Host.Cancel)
       Assert.Equal(-18, code)
       Assert.Equal(2, Directory.GetFiles(folder, "*", SearchOption.AllDirectories).Length)
+
+      Assert.True(New UPIC_print().print(Nothing) < 0)
    End Sub
 
 End Class
