@@ -24,10 +24,10 @@ Partial Public Class UPIC_ribbon1
    Private Sub btnPrint_Click(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles btnPrint.Click
       Try
          Dim UPIC As New UPIC_print
-         ' The result code from print is not read, and any exception stops here.
+         ' The result code from print is not read. An exception, such as no open window, is shown.
          UPIC.print()
       Catch ex As Exception
-
+         System.Windows.Forms.MessageBox.Show("印刷実行中にエラーが発生しました。" & vbNewLine & ex.Message)
 
       End Try
    End Sub
