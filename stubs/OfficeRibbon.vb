@@ -6,7 +6,6 @@ Imports System.Drawing
 
 Namespace Microsoft.Office.Core
    Public Enum RibbonControlSize
-      RibbonControlSizeRegular
       RibbonControlSizeLarge
    End Enum
 End Namespace
@@ -14,7 +13,6 @@ End Namespace
 Namespace Microsoft.Office.Tools.Ribbon
 
    Public Enum RibbonControlIdType
-      Custom
       Office
    End Enum
 
