@@ -286,8 +286,8 @@ Public Class UPIC_print
          printDoc.Print()
 
          'ファイル削除
-         Kill(filepath_working & "\inputUPIC" & "*.bmp")
-         Kill(filepath_working & "\outputUPIC" & "*.bmp")
+         Kill(filepath_working & FILENAME_INPUT & "*" & FILENAME_EXTENSION)
+         Kill(filepath_working & FILENAME_OUTPUT & "*" & FILENAME_EXTENSION)
       Catch ex As Exception
          ret_macro = -1
       End Try
