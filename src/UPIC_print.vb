@@ -130,7 +130,7 @@ Public Class UPIC_print
             If (printCtrl.PrinterSettings.CanDuplex) Then
                ' Duplex is copied only when the chosen printer reports it can duplex. Otherwise
                ' the document keeps its default.
-               printDoc.PrinterSettings.Duplex = printCtrl.PrinterSettings.Duplex()
+               printDoc.PrinterSettings.Duplex = printCtrl.PrinterSettings.Duplex
             End If
             '注意！！
             '選択した場合に[SlideRange.SlidesIndex]が１になるが
@@ -485,7 +485,7 @@ Public Class UPIC_print
 
       boundsRate = printDoc.DefaultPageSettings.Bounds.Width / printDoc.DefaultPageSettings.Bounds.Height
 
-      imgRate = CDbl(ImgWidth) / CDbl(ImgHeight)
+      imgRate = ImgWidth / ImgHeight
 
       Dim size As New Size()
 
