@@ -46,7 +46,6 @@ Partial Public Class UPIC_ribbon1
                           ByVal Filename As String) As String
 
       Dim RetS As String
-      Dim Cnt As Integer
       Dim Ln As Integer
 
       'ファイルの存在チェック
@@ -65,7 +64,7 @@ Partial Public Class UPIC_ribbon1
          Ln = Len(RetS)
 
          'INIファイルの読み込み
-         Cnt = GetPrivateProfileString(ApName, KeyName, Defaults, RetS, Ln, Filename)
+         GetPrivateProfileString(ApName, KeyName, Defaults, RetS, Ln, Filename)
 
          'RetSを結果文字列の長さまで切り縮める
          RetS = Left(RetS, InStr(RetS, vbNullChar) - 1)
@@ -86,8 +85,6 @@ Partial Public Class UPIC_ribbon1
       Dim RetStr As String = ""
       'インストールパス
       Dim registPath As String = ""
-      'レジストリパスのバックアップ
-      Dim bak_registPath As String = ""
 
       '================================================================
 
@@ -95,9 +92,6 @@ Partial Public Class UPIC_ribbon1
 
          'レジストリパス名の設定
          registPath = "Software\PLUS\UpicNotepadOffice\"
-
-         '作業用レジストリパスの設定
-         bak_registPath = registPath
 
          ' Reads from HKEY_LOCAL_MACHINE. A missing key or value raises NullReferenceException,
          ' which is caught below, and an empty string is returned, so the INI file is then looked
