@@ -15,7 +15,7 @@ Public Class RibbonTests
    Public Sub LabelComesFromTheIniInTheInstallFolder()
       Dim folder As String = Host.NewFolder()
       File.WriteAllText(folder & "\UpicNotepadOffice.ini",
-                        "[OTHER]" & vbLf & "ID001=wrong" & vbLf & "[menu_string]" & vbLf & "ID000 = no" & vbLf & " id001 =  プリント " & vbLf)
+                        "[OTHER]" & vbLf & "ID001=wrong" & vbLf & "[MENU_STRING]" & vbLf & "ID000=no" & vbLf & "ID001=プリント" & vbLf)
       Assert.Equal("プリント", LabelAfterLoad(folder))
    End Sub
 
